@@ -1,0 +1,1 @@
+CREATE TABLE [prc] ([lat] INT NOT NULL, [lon] INT NOT NULL, [prc] REAL NOT NULL, [date] INT NOT NULL);

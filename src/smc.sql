@@ -1,0 +1,1 @@
+CREATE TABLE [smc] ([lat] INT NOT NULL, [lon] INT NOT NULL, [smc] REAL NOT NULL, [date] INT NOT NULL);

@@ -1,0 +1,1 @@
+CREATE TABLE [snd] ([lat] INT NOT NULL, [lon] INT NOT NULL, [snd] REAL NOT NULL, [date] INT NOT NULL);

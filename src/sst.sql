@@ -1,0 +1,1 @@
+CREATE TABLE [sst] ([lat] INT NOT NULL, [lon] INT NOT NULL, [sst] REAL NOT NULL, [date] INT NOT NULL);

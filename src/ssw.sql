@@ -1,0 +1,1 @@
+CREATE TABLE [ssw] ([lat] INT NOT NULL, [lon] INT NOT NULL, [ssw] REAL NOT NULL, [date] INT NOT NULL);
