@@ -5,7 +5,7 @@ Public Class ClassJaxaOpenApi
     ''' <summary>
     ''' Each request adds the data kind code and "all" to this base.
     ''' </summary>
-    Public Const _urlBase As String = "https://joa.epi.bz/api/"
+    Public ReadOnly _urlBase As String = My.Settings.UrlBase
     ''' <summary>
     ''' One member per data kind that has a GetData function below.
     ''' </summary>
