@@ -1305,7 +1305,7 @@ Public Class ClassJaxaOpenApi
             If Directory.Exists(frmMain.txtSetting_OutputFolder.Text) Then
                 ' The colour set name is part of the file name, so the same day exported with
                 ' different colour sets gives separate files.
-                Dim imageFile As String = frmMain.txtSetting_OutputFolder.Text & "\" & dataType & "_" & dateInt.ToString & "_(" & colset & ").png"
+                Dim imageFile As String = Path.Combine(frmMain.txtSetting_OutputFolder.Text, dataType & "_" & dateInt.ToString & "_(" & colset & ").png")
                 bm.Save(imageFile, System.Drawing.Imaging.ImageFormat.Png)
                 _logfile.Add("imageFile: " & imageFile)
                 _logfile.AddLogTable(LogFile.CountLogType.CreateBitmap, dataType)
@@ -1398,7 +1398,7 @@ Public Class ClassJaxaOpenApi
             Next
             Application.DoEvents()
             If Directory.Exists(frmMain.txtSetting_OutputFolder.Text) Then
-                Dim imageFile As String = frmMain.txtSetting_OutputFolder.Text & "\" & dataType & "_" & dateInt.ToString & "_(" & colset & ").png"
+                Dim imageFile As String = Path.Combine(frmMain.txtSetting_OutputFolder.Text, dataType & "_" & dateInt.ToString & "_(" & colset & ").png")
                 bm.Save(imageFile, System.Drawing.Imaging.ImageFormat.Png)
                 _logfile.Add("imageFile: " & imageFile)
                 _logfile.AddLogTable(LogFile.CountLogType.CreateBitmap, dataType)
@@ -1450,7 +1450,7 @@ Public Class ClassJaxaOpenApi
                 ' extension throws, and the plain path plus "w" is returned instead.
                 exts = ext.Substring(0, 2) & ext.Substring(3, 1) & "w"
             End If
-            bm_w = dir & "\" & filename & exts
+            bm_w = Path.Combine(dir, filename & exts)
         Catch ex As Exception
             Debug.Print("GetWorldFileName:" & ex.Message)
         End Try
@@ -1570,7 +1570,7 @@ Public Class ClassJaxaOpenApi
             gridHeader.sColorSet = GetSJisFixedString(dataType & Chr(0), 76)
 
             If Directory.Exists(frmMain.txtSetting_OutputFolder.Text) Then
-                Dim GrdFile As String = frmMain.txtSetting_OutputFolder.Text & "\" & dataType & "_" & dateInt.ToString & ".grd"
+                Dim GrdFile As String = Path.Combine(frmMain.txtSetting_OutputFolder.Text, dataType & "_" & dateInt.ToString & ".grd")
                 _logfile.Add("grdFile: " & GrdFile)
                 _logfile.AddLogTable(LogFile.CountLogType.CreateGRD, dataType)
                 ' The stream is opened with CreateNew, which throws if the file exists, so any
