@@ -29,14 +29,20 @@ Public Class ClassJaxaOpenApi
         _logfile.Add("出力種別: " & outputType)
         Dim iDate As Date
         Dim getIDate As Long
-        Dim fDate As Date = frmMain.dtpGetMap_from.Value
-        Dim tDate As Date = frmMain.dtpGetMap_to.Value
+        Dim fDate As Date = frmMain.dtpGetMap_from.Value.Date
+        Dim tDate As Date = frmMain.dtpGetMap_to.Value.Date
         _logfile.Add("開始日付: " & fDate.ToString("yyyy/MM/dd"))
         _logfile.Add("終了日付: " & tDate.ToString("yyyy/MM/dd"))
         My.Settings.Save()
         getIDate = DateDiff(DateInterval.Day, fDate, tDate, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
         If getIDate < 0 Then
             MessageBox.Show("日付の設定が正しくありません:" & fDate.ToString("yyyy/MM/dd") & " " & tDate.ToString("yyyy/MM/dd"))
+            Return ""
+        End If
+        ' Latitude, longitude and range are read as numbers below, so the run stops here as well when
+        ' one of them is not a number.
+        If IsNumeric(frmMain.txtGetMap_lat.Text) = False Or IsNumeric(frmMain.txtGetMap_lon.Text) = False Or IsNumeric(frmMain.cboGetMap_Range.Text) = False Then
+            MessageBox.Show("位置の設定が正しくありません:" & frmMain.txtGetMap_lat.Text & " " & frmMain.txtGetMap_lon.Text & " " & frmMain.cboGetMap_Range.Text)
             Return ""
         End If
         'キャッシュのクリア
@@ -244,8 +250,8 @@ Public Class ClassJaxaOpenApi
         _logfile.Add("出力種別: " & outputType & " " & DataCol)
         Dim iDate As Date
         Dim getIDate As Long
-        Dim fDate As Date = frmMain.dtpGetMap_from.Value
-        Dim tDate As Date = frmMain.dtpGetMap_to.Value
+        Dim fDate As Date = frmMain.dtpGetMap_from.Value.Date
+        Dim tDate As Date = frmMain.dtpGetMap_to.Value.Date
         _logfile.Add("開始日付: " & fDate.ToString("yyyy/MM/dd"))
         _logfile.Add("終了日付: " & tDate.ToString("yyyy/MM/dd"))
         My.Settings.Save()
@@ -254,6 +260,12 @@ Public Class ClassJaxaOpenApi
         ' before anything is cleared or requested.
         If getIDate < 0 Then
             MessageBox.Show("日付の設定が正しくありません:" & fDate.ToString("yyyy/MM/dd") & " " & tDate.ToString("yyyy/MM/dd"))
+            Return ""
+        End If
+        ' Latitude, longitude and range are read as numbers below, so the run stops here as well when
+        ' one of them is not a number.
+        If IsNumeric(frmMain.txtGetMap_lat.Text) = False Or IsNumeric(frmMain.txtGetMap_lon.Text) = False Or IsNumeric(frmMain.cboGetMap_Range.Text) = False Then
+            MessageBox.Show("位置の設定が正しくありません:" & frmMain.txtGetMap_lat.Text & " " & frmMain.txtGetMap_lon.Text & " " & frmMain.cboGetMap_Range.Text)
             Return ""
         End If
         'キャッシュのクリア
@@ -487,14 +499,20 @@ Public Class ClassJaxaOpenApi
         _logfile.Add("出力種別: " & outputType & " " & DataCol)
         Dim iDate As Date
         Dim getIDate As Long
-        Dim fDate As Date = frmMain.dtpGetMap_from.Value
-        Dim tDate As Date = frmMain.dtpGetMap_to.Value
+        Dim fDate As Date = frmMain.dtpGetMap_from.Value.Date
+        Dim tDate As Date = frmMain.dtpGetMap_to.Value.Date
         _logfile.Add("開始日付: " & fDate.ToString("yyyy/MM/dd"))
         _logfile.Add("終了日付: " & tDate.ToString("yyyy/MM/dd"))
         My.Settings.Save()
         getIDate = DateDiff(DateInterval.Day, fDate, tDate, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
         If getIDate < 0 Then
             MessageBox.Show("日付の設定が正しくありません:" & fDate.ToString("yyyy/MM/dd") & " " & tDate.ToString("yyyy/MM/dd"))
+            Return ""
+        End If
+        ' Latitude, longitude and range are read as numbers below, so the run stops here as well when
+        ' one of them is not a number.
+        If IsNumeric(frmMain.txtGetMap_lat.Text) = False Or IsNumeric(frmMain.txtGetMap_lon.Text) = False Or IsNumeric(frmMain.cboGetMap_Range.Text) = False Then
+            MessageBox.Show("位置の設定が正しくありません:" & frmMain.txtGetMap_lat.Text & " " & frmMain.txtGetMap_lon.Text & " " & frmMain.cboGetMap_Range.Text)
             Return ""
         End If
         'キャッシュのクリア
@@ -678,14 +696,20 @@ Public Class ClassJaxaOpenApi
         _logfile.Add("出力種別: " & outputType & " " & DataCol)
         Dim iDate As Date
         Dim getIDate As Long
-        Dim fDate As Date = frmMain.dtpGetMap_from.Value
-        Dim tDate As Date = frmMain.dtpGetMap_to.Value
+        Dim fDate As Date = frmMain.dtpGetMap_from.Value.Date
+        Dim tDate As Date = frmMain.dtpGetMap_to.Value.Date
         _logfile.Add("開始日付: " & fDate.ToString("yyyy/MM/dd"))
         _logfile.Add("終了日付: " & tDate.ToString("yyyy/MM/dd"))
         My.Settings.Save()
         getIDate = DateDiff(DateInterval.Day, fDate, tDate, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
         If getIDate < 0 Then
             MessageBox.Show("日付の設定が正しくありません:" & fDate.ToString("yyyy/MM/dd") & " " & tDate.ToString("yyyy/MM/dd"))
+            Return ""
+        End If
+        ' Latitude, longitude and range are read as numbers below, so the run stops here as well when
+        ' one of them is not a number.
+        If IsNumeric(frmMain.txtGetMap_lat.Text) = False Or IsNumeric(frmMain.txtGetMap_lon.Text) = False Or IsNumeric(frmMain.cboGetMap_Range.Text) = False Then
+            MessageBox.Show("位置の設定が正しくありません:" & frmMain.txtGetMap_lat.Text & " " & frmMain.txtGetMap_lon.Text & " " & frmMain.cboGetMap_Range.Text)
             Return ""
         End If
         'キャッシュのクリア
@@ -869,14 +893,20 @@ Public Class ClassJaxaOpenApi
         _logfile.Add("出力種別: " & outputType & " " & DataCol)
         Dim iDate As Date
         Dim getIDate As Long
-        Dim fDate As Date = frmMain.dtpGetMap_from.Value
-        Dim tDate As Date = frmMain.dtpGetMap_to.Value
+        Dim fDate As Date = frmMain.dtpGetMap_from.Value.Date
+        Dim tDate As Date = frmMain.dtpGetMap_to.Value.Date
         _logfile.Add("開始日付: " & fDate.ToString("yyyy/MM/dd"))
         _logfile.Add("終了日付: " & tDate.ToString("yyyy/MM/dd"))
         My.Settings.Save()
         getIDate = DateDiff(DateInterval.Day, fDate, tDate, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
         If getIDate < 0 Then
             MessageBox.Show("日付の設定が正しくありません:" & fDate.ToString("yyyy/MM/dd") & " " & tDate.ToString("yyyy/MM/dd"))
+            Return ""
+        End If
+        ' Latitude, longitude and range are read as numbers below, so the run stops here as well when
+        ' one of them is not a number.
+        If IsNumeric(frmMain.txtGetMap_lat.Text) = False Or IsNumeric(frmMain.txtGetMap_lon.Text) = False Or IsNumeric(frmMain.cboGetMap_Range.Text) = False Then
+            MessageBox.Show("位置の設定が正しくありません:" & frmMain.txtGetMap_lat.Text & " " & frmMain.txtGetMap_lon.Text & " " & frmMain.cboGetMap_Range.Text)
             Return ""
         End If
         'キャッシュのクリア
@@ -1060,14 +1090,20 @@ Public Class ClassJaxaOpenApi
         _logfile.Add("出力種別: " & outputType & " " & DataCol)
         Dim iDate As Date
         Dim getIDate As Long
-        Dim fDate As Date = frmMain.dtpGetMap_from.Value
-        Dim tDate As Date = frmMain.dtpGetMap_to.Value
+        Dim fDate As Date = frmMain.dtpGetMap_from.Value.Date
+        Dim tDate As Date = frmMain.dtpGetMap_to.Value.Date
         _logfile.Add("開始日付: " & fDate.ToString("yyyy/MM/dd"))
         _logfile.Add("終了日付: " & tDate.ToString("yyyy/MM/dd"))
         My.Settings.Save()
         getIDate = DateDiff(DateInterval.Day, fDate, tDate, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
         If getIDate < 0 Then
             MessageBox.Show("日付の設定が正しくありません:" & fDate.ToString("yyyy/MM/dd") & " " & tDate.ToString("yyyy/MM/dd"))
+            Return ""
+        End If
+        ' Latitude, longitude and range are read as numbers below, so the run stops here as well when
+        ' one of them is not a number.
+        If IsNumeric(frmMain.txtGetMap_lat.Text) = False Or IsNumeric(frmMain.txtGetMap_lon.Text) = False Or IsNumeric(frmMain.cboGetMap_Range.Text) = False Then
+            MessageBox.Show("位置の設定が正しくありません:" & frmMain.txtGetMap_lat.Text & " " & frmMain.txtGetMap_lon.Text & " " & frmMain.cboGetMap_Range.Text)
             Return ""
         End If
         'キャッシュのクリア

@@ -13,10 +13,10 @@ Public Class LogFile
 #Region "Public Sub Add(ByVal logMessage As String)"
     Public Sub Add(ByVal logMessage As String)
         Try
-            ' The file's existence stands in for "writer already open": the first call creates the
-            ' file and sw with append False, and later calls reuse sw. Exceptions are swallowed,
-            ' so a write failure never reaches the caller.
-            If System.IO.File.Exists(_logFilePath) = False Then
+            ' The first call creates the file and sw with append False, replacing a file left at the
+            ' same path, and later calls reuse sw. Exceptions are swallowed, so a write failure never
+            ' reaches the caller.
+            If sw Is Nothing Then
                 sw = New System.IO.StreamWriter(_logFilePath, False)
             End If
 
@@ -90,9 +90,8 @@ Public Class LogFile
 #Region "Public Sub Close()"
     Public Sub Close()
         Try
-            ' File existence is the sign that Add opened sw; if no line was written, nothing is
-            ' closed, shown or opened.
-            If System.IO.File.Exists(_logFilePath) = True Then
+            ' If no line was written, sw was never opened, and nothing is closed, shown or opened.
+            If sw IsNot Nothing Then
                 sw.Close()
                 If My.Settings.LogShowFilePath = True Then
                     MessageBox.Show("ログファイル" & vbCrLf & _logFilePath, "JAXA OPEN APIツール", MessageBoxButtons.OK, MessageBoxIcon.Information)

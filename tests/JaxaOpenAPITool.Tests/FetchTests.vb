@@ -45,7 +45,8 @@ Public Class FetchTests
     <Fact>
     Public Sub FetchCachesAndWritesPngWorldFileAndGrdForEachKindAndDay()
         Dim days() As Date = {#2/1/2013#, #2/2/2013#}
-        Dim form As frmMain = FormFor("fetch", days(0), days(1), kinds)
+        ' The end picker's time of day is earlier than the start picker's; the end day still runs.
+        Dim form As frmMain = FormFor("fetch", days(0).AddHours(12), days(1).AddHours(8), kinds)
         Dim output As String = form.txtSetting_OutputFolder.Text
         For Each kind In kinds
             For Each day In days
@@ -122,6 +123,19 @@ Public Class FetchTests
     End Sub
 
     <Fact>
+    Public Sub RunLogReplacesALeftOverFileOfTheSameName()
+        NewForm()
+        Dim logPath As String = Path.Combine(NewFolder("leftover"), "run.log")
+        File.WriteAllText(logPath, "old" & vbLf)
+        Dim logFile As New LogFile(logPath)
+
+        logFile.Add("new")
+        logFile.Close()
+
+        Assert.EndsWith(" new", Assert.Single(File.ReadAllLines(logPath)))
+    End Sub
+
+    <Fact>
     Public Sub CachedTilesAreNotRequestedAgain()
         Dim day As Date = #5/1/2013#
         Dim form As frmMain = FormFor("cached", day, day, "smc")
@@ -164,26 +178,39 @@ Public Class FetchTests
         Assert.Equal(1, CachedRows("sst", day))
     End Sub
 
-    <Fact>
-    Public Sub EndDateBeforeStartDateShowsAMessageAndFetchesNothing()
-        Dim form As frmMain = FormFor("baddates", #6/2/2013#, #6/1/2013#, "prc")
-        AddApiRow("prc", #6/1/2013#, "35.05", "139.05", "1")
-        Dim messages As Integer = 0
-        Dim log() As String
+    ''' <summary>
+    ''' Clicks 取得, closing each message box that opens, and gives the run's log lines and the number
+    ''' of messages.
+    ''' </summary>
+    Private Shared Function RunClosingMessages(ByVal form As frmMain, ByRef messages As Integer) As String()
         Using closer As New Timer With {.Interval = 100}
+            Dim shown As Integer = 0
             AddHandler closer.Tick, Sub()
                                         For Each dialog In Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot form).ToArray
-                                            messages += 1
+                                            shown += 1
                                             dialog.Close()
                                         Next
                                     End Sub
             closer.Start()
-            log = Run(form.btnGetMap, form.txtSetting_OutputFolder.Text)
+            RunClosingMessages = Run(form.btnGetMap, form.txtSetting_OutputFolder.Text)
+            messages = shown
         End Using
+    End Function
 
-        Assert.Equal(1, messages)
-        Assert.Equal(1, Count(log, "RequestWebService: 0件"))
-        Assert.Equal(0, CachedRows("prc", #6/1/2013#))
-        Assert.Empty(Directory.GetFiles(form.txtSetting_OutputFolder.Text, "prc_*"))
+    <Fact>
+    Public Sub BadDatesOrPlaceShowAMessageAndFetchNothing()
+        AddApiRow("prc", #6/1/2013#, "35.05", "139.05", "1")
+        For Each emptyLat In {False, True}
+            Dim form As frmMain = If(emptyLat, FormFor("badplace", #6/1/2013#, #6/1/2013#, "prc"), FormFor("baddates", #6/2/2013#, #6/1/2013#, "prc"))
+            If emptyLat Then form.txtGetMap_lat.Text = ""
+            Dim messages As Integer
+
+            Dim log() As String = RunClosingMessages(form, messages)
+
+            Assert.Equal(1, messages)
+            Assert.Equal(1, Count(log, "RequestWebService: 0件"))
+            Assert.Equal(0, CachedRows("prc", #6/1/2013#))
+            Assert.Empty(Directory.GetFiles(form.txtSetting_OutputFolder.Text, "prc_*"))
+        Next
     End Sub
 End Class
