@@ -1279,7 +1279,7 @@ Public Class ClassJaxaOpenApi
     ''' <summary>
     ''' Draws the day's cells at 0.1 degree per pixel by looking up each pixel's centre in the day's
     ''' table, and writes a world file. Called from GetDataTest. Any failure abandons the whole
-    ''' image without a message.
+    ''' image, and its message is logged.
     ''' </summary>
     Private Sub CreateBitmap(ByVal dataType As String, ByVal dateInt As Integer, ByVal latMin As Double, ByVal lonMin As Double, ByVal latMax As Double, ByVal lonMax As Double, ByVal colset As String)
 
@@ -1369,8 +1369,10 @@ Public Class ClassJaxaOpenApi
                 sw.WriteLine(pxMax.ToString)
                 sw.Close()
             End If
+            bm.Dispose()
 
         Catch ex As Exception
+            _logfile.Add(ex.Message)
         End Try
 
     End Sub
@@ -1462,8 +1464,10 @@ Public Class ClassJaxaOpenApi
                 sw.WriteLine(pxMax.ToString)
                 sw.Close()
             End If
+            bm.Dispose()
 
         Catch ex As Exception
+            _logfile.Add(ex.Message)
         End Try
 
     End Sub
@@ -1698,7 +1702,7 @@ Public Class ClassJaxaOpenApi
 
 
         Catch ex As Exception
-
+            _logfile.Add(ex.Message)
         End Try
 
     End Sub
