@@ -21,6 +21,18 @@ Public Class ClassJaxaOpenApi
     ''' </summary>
     Public Const _token As String = "YOUR_API_TOKEN"
     ''' <summary>
+    ''' Latitude, longitude and range are read as numbers by each GetData function. If one of them
+    ''' is not a number, a message is shown and False is returned, and the run stops before anything
+    ''' is cleared or requested, as it does for a bad date range.
+    ''' </summary>
+    Private Function PlaceIsNumeric() As Boolean
+        If IsNumeric(frmMain.txtGetMap_lat.Text) = False Or IsNumeric(frmMain.txtGetMap_lon.Text) = False Or IsNumeric(frmMain.cboGetMap_Range.Text) = False Then
+            MessageBox.Show("位置の設定が正しくありません:" & frmMain.txtGetMap_lat.Text & " " & frmMain.txtGetMap_lon.Text & " " & frmMain.cboGetMap_Range.Text)
+            Return False
+        End If
+        Return True
+    End Function
+    ''' <summary>
     ''' Rainfall run with the same steps as GetData日降水量. This one requests every uncached tile
     ''' whatever the cache-only setting, and draws the PNG with CreateBitmap.
     ''' </summary>
@@ -39,10 +51,7 @@ Public Class ClassJaxaOpenApi
             MessageBox.Show("日付の設定が正しくありません:" & fDate.ToString("yyyy/MM/dd") & " " & tDate.ToString("yyyy/MM/dd"))
             Return ""
         End If
-        ' Latitude, longitude and range are read as numbers below, so the run stops here as well when
-        ' one of them is not a number.
-        If IsNumeric(frmMain.txtGetMap_lat.Text) = False Or IsNumeric(frmMain.txtGetMap_lon.Text) = False Or IsNumeric(frmMain.cboGetMap_Range.Text) = False Then
-            MessageBox.Show("位置の設定が正しくありません:" & frmMain.txtGetMap_lat.Text & " " & frmMain.txtGetMap_lon.Text & " " & frmMain.cboGetMap_Range.Text)
+        If PlaceIsNumeric() = False Then
             Return ""
         End If
         'キャッシュのクリア
@@ -262,10 +271,7 @@ Public Class ClassJaxaOpenApi
             MessageBox.Show("日付の設定が正しくありません:" & fDate.ToString("yyyy/MM/dd") & " " & tDate.ToString("yyyy/MM/dd"))
             Return ""
         End If
-        ' Latitude, longitude and range are read as numbers below, so the run stops here as well when
-        ' one of them is not a number.
-        If IsNumeric(frmMain.txtGetMap_lat.Text) = False Or IsNumeric(frmMain.txtGetMap_lon.Text) = False Or IsNumeric(frmMain.cboGetMap_Range.Text) = False Then
-            MessageBox.Show("位置の設定が正しくありません:" & frmMain.txtGetMap_lat.Text & " " & frmMain.txtGetMap_lon.Text & " " & frmMain.cboGetMap_Range.Text)
+        If PlaceIsNumeric() = False Then
             Return ""
         End If
         'キャッシュのクリア
@@ -509,10 +515,7 @@ Public Class ClassJaxaOpenApi
             MessageBox.Show("日付の設定が正しくありません:" & fDate.ToString("yyyy/MM/dd") & " " & tDate.ToString("yyyy/MM/dd"))
             Return ""
         End If
-        ' Latitude, longitude and range are read as numbers below, so the run stops here as well when
-        ' one of them is not a number.
-        If IsNumeric(frmMain.txtGetMap_lat.Text) = False Or IsNumeric(frmMain.txtGetMap_lon.Text) = False Or IsNumeric(frmMain.cboGetMap_Range.Text) = False Then
-            MessageBox.Show("位置の設定が正しくありません:" & frmMain.txtGetMap_lat.Text & " " & frmMain.txtGetMap_lon.Text & " " & frmMain.cboGetMap_Range.Text)
+        If PlaceIsNumeric() = False Then
             Return ""
         End If
         'キャッシュのクリア
@@ -706,10 +709,7 @@ Public Class ClassJaxaOpenApi
             MessageBox.Show("日付の設定が正しくありません:" & fDate.ToString("yyyy/MM/dd") & " " & tDate.ToString("yyyy/MM/dd"))
             Return ""
         End If
-        ' Latitude, longitude and range are read as numbers below, so the run stops here as well when
-        ' one of them is not a number.
-        If IsNumeric(frmMain.txtGetMap_lat.Text) = False Or IsNumeric(frmMain.txtGetMap_lon.Text) = False Or IsNumeric(frmMain.cboGetMap_Range.Text) = False Then
-            MessageBox.Show("位置の設定が正しくありません:" & frmMain.txtGetMap_lat.Text & " " & frmMain.txtGetMap_lon.Text & " " & frmMain.cboGetMap_Range.Text)
+        If PlaceIsNumeric() = False Then
             Return ""
         End If
         'キャッシュのクリア
@@ -903,10 +903,7 @@ Public Class ClassJaxaOpenApi
             MessageBox.Show("日付の設定が正しくありません:" & fDate.ToString("yyyy/MM/dd") & " " & tDate.ToString("yyyy/MM/dd"))
             Return ""
         End If
-        ' Latitude, longitude and range are read as numbers below, so the run stops here as well when
-        ' one of them is not a number.
-        If IsNumeric(frmMain.txtGetMap_lat.Text) = False Or IsNumeric(frmMain.txtGetMap_lon.Text) = False Or IsNumeric(frmMain.cboGetMap_Range.Text) = False Then
-            MessageBox.Show("位置の設定が正しくありません:" & frmMain.txtGetMap_lat.Text & " " & frmMain.txtGetMap_lon.Text & " " & frmMain.cboGetMap_Range.Text)
+        If PlaceIsNumeric() = False Then
             Return ""
         End If
         'キャッシュのクリア
@@ -1100,10 +1097,7 @@ Public Class ClassJaxaOpenApi
             MessageBox.Show("日付の設定が正しくありません:" & fDate.ToString("yyyy/MM/dd") & " " & tDate.ToString("yyyy/MM/dd"))
             Return ""
         End If
-        ' Latitude, longitude and range are read as numbers below, so the run stops here as well when
-        ' one of them is not a number.
-        If IsNumeric(frmMain.txtGetMap_lat.Text) = False Or IsNumeric(frmMain.txtGetMap_lon.Text) = False Or IsNumeric(frmMain.cboGetMap_Range.Text) = False Then
-            MessageBox.Show("位置の設定が正しくありません:" & frmMain.txtGetMap_lat.Text & " " & frmMain.txtGetMap_lon.Text & " " & frmMain.cboGetMap_Range.Text)
+        If PlaceIsNumeric() = False Then
             Return ""
         End If
         'キャッシュのクリア
