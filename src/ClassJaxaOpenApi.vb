@@ -148,9 +148,9 @@ Public Class ClassJaxaOpenApi
                             ' for this tile only.
                             Dim _result As String = doc.DocumentElement.SelectSingleNode("/response/result").InnerText
                             If _result = "ok" Then
-                                Dim dlat As New Integer
-                                Dim dlon As New Integer
-                                Dim daValue As New Single
+                                Dim dlat As Integer
+                                Dim dlon As Integer
+                                Dim daValue As Single
                                 _logfile.AddLogTable(LogFile.CountLogType.ResultOk, "")
                                 ' -99999 marks a field that is missing or not numeric. The check
                                 ' before adding a row relies on it.
@@ -378,9 +378,9 @@ Public Class ClassJaxaOpenApi
                             Dim _result As String = doc.DocumentElement.SelectSingleNode("/response/result").InnerText
                             _logfile.Add("Result: " & _result)
                             If _result = "ok" Then
-                                Dim dlat As New Integer
-                                Dim dlon As New Integer
-                                Dim daValue As New Single
+                                Dim dlat As Integer
+                                Dim dlon As Integer
+                                Dim daValue As Single
                                 _logfile.AddLogTable(LogFile.CountLogType.ResultOk, "")
 
                                 dlat = -99999 : dlon = -99999 : daValue = -99999
@@ -595,9 +595,9 @@ Public Class ClassJaxaOpenApi
                             Dim _result As String = doc.DocumentElement.SelectSingleNode("/response/result").InnerText
                             _logfile.Add("Result: " & _result)
                             If _result = "ok" Then
-                                Dim dlat As New Integer
-                                Dim dlon As New Integer
-                                Dim daValue As New Single
+                                Dim dlat As Integer
+                                Dim dlon As Integer
+                                Dim daValue As Single
                                 _logfile.AddLogTable(LogFile.CountLogType.ResultOk, "")
 
                                 dlat = -99999 : dlon = -99999 : daValue = -99999
@@ -789,9 +789,9 @@ Public Class ClassJaxaOpenApi
                             Dim _result As String = doc.DocumentElement.SelectSingleNode("/response/result").InnerText
                             _logfile.Add("Result: " & _result)
                             If _result = "ok" Then
-                                Dim dlat As New Integer
-                                Dim dlon As New Integer
-                                Dim daValue As New Single
+                                Dim dlat As Integer
+                                Dim dlon As Integer
+                                Dim daValue As Single
                                 _logfile.AddLogTable(LogFile.CountLogType.ResultOk, "")
 
                                 dlat = -99999 : dlon = -99999 : daValue = -99999
@@ -983,9 +983,9 @@ Public Class ClassJaxaOpenApi
                             Dim _result As String = doc.DocumentElement.SelectSingleNode("/response/result").InnerText
                             _logfile.Add("Result: " & _result)
                             If _result = "ok" Then
-                                Dim dlat As New Integer
-                                Dim dlon As New Integer
-                                Dim daValue As New Single
+                                Dim dlat As Integer
+                                Dim dlon As Integer
+                                Dim daValue As Single
                                 _logfile.AddLogTable(LogFile.CountLogType.ResultOk, "")
 
                                 dlat = -99999 : dlon = -99999 : daValue = -99999
@@ -1177,9 +1177,9 @@ Public Class ClassJaxaOpenApi
                             Dim _result As String = doc.DocumentElement.SelectSingleNode("/response/result").InnerText
                             _logfile.Add("Result: " & _result)
                             If _result = "ok" Then
-                                Dim dlat As New Integer
-                                Dim dlon As New Integer
-                                Dim daValue As New Single
+                                Dim dlat As Integer
+                                Dim dlon As Integer
+                                Dim daValue As Single
                                 _logfile.AddLogTable(LogFile.CountLogType.ResultOk, "")
 
                                 dlat = -99999 : dlon = -99999 : daValue = -99999
@@ -1496,9 +1496,8 @@ Public Class ClassJaxaOpenApi
     ''' value of 12 takes the row for 10.
     ''' </summary>
     Public Sub GetColor(ByVal value As Single, ByRef R As Integer, ByRef G As Integer, ByRef B As Integer, ByRef A As Integer)
-        Dim findValue As Single = value
         Try
-            Dim query = From col In dtColorset Where col.range <= findValue Order By col.range Descending
+            Dim query = From col In dtColorset Where col.range <= value Order By col.range Descending
             Dim qr() As mainDataSet.colorsetRow = query.ToArray
             If qr.Count > 0 Then
                 R = qr(0).R
