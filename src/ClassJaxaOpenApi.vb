@@ -1342,25 +1342,25 @@ Public Class ClassJaxaOpenApi
 
                 Dim bm_w As String = GetWorldFileName(imageFile)
                 Dim sw As New StreamWriter(New FileStream(bm_w, FileMode.Create))
-                Dim pxMin As Double = lonMin
-                Dim pxMax As Double = latMax
-                Dim pxMin_w As Double = lonMax
-                Dim pxMax_w As Double = latMin
+                Dim pxLeft As Double = lonMin
+                Dim pxTop As Double = latMax
+                Dim pxRight As Double = lonMax
+                Dim pxBottom As Double = latMin
                 ' Degrees per pixel. A 2.0 degree span over 20 pixels gives 0.1.
-                Dim pxSizeX As Double = Math.Abs(pxMin_w - pxMin) / xsize
-                Dim pxSizeY As Double = Math.Abs(pxMax - pxMax_w) / ysize
+                Dim pxSizeX As Double = Math.Abs(pxRight - pxLeft) / xsize
+                Dim pxSizeY As Double = Math.Abs(pxTop - pxBottom) / ysize
                 ' The world file gives the centre of the upper-left pixel, not its corner. With
                 ' lonMin 139.0 and 0.1 degree pixels this is 139.05.
-                pxMin += pxSizeX / 2
-                pxMax -= pxSizeY / 2
+                pxLeft += pxSizeX / 2
+                pxTop -= pxSizeY / 2
                 ' Six world-file lines: x pixel size, two rotation terms, negative y pixel size
                 ' (rows run north to south), then the x and y of the upper-left pixel centre.
                 sw.WriteLine(pxSizeX.ToString)
                 sw.WriteLine("0.0")
                 sw.WriteLine("0.0")
                 sw.WriteLine((pxSizeY * -1).ToString)
-                sw.WriteLine(pxMin.ToString)
-                sw.WriteLine(pxMax.ToString)
+                sw.WriteLine(pxLeft.ToString)
+                sw.WriteLine(pxTop.ToString)
                 sw.Close()
             End If
             bm.Dispose()
@@ -1437,25 +1437,25 @@ Public Class ClassJaxaOpenApi
 
                 Dim bm_w As String = GetWorldFileName(imageFile)
                 Dim sw As New StreamWriter(New FileStream(bm_w, FileMode.Create))
-                Dim pxMin As Double = lonMin
-                Dim pxMax As Double = latMax
-                Dim pxMin_w As Double = lonMax
-                Dim pxMax_w As Double = latMin
+                Dim pxLeft As Double = lonMin
+                Dim pxTop As Double = latMax
+                Dim pxRight As Double = lonMax
+                Dim pxBottom As Double = latMin
                 ' Degrees per pixel. A 2.0 degree span over 20 pixels gives 0.1.
-                Dim pxSizeX As Double = Math.Abs(pxMin_w - pxMin) / xsize
-                Dim pxSizeY As Double = Math.Abs(pxMax - pxMax_w) / ysize
+                Dim pxSizeX As Double = Math.Abs(pxRight - pxLeft) / xsize
+                Dim pxSizeY As Double = Math.Abs(pxTop - pxBottom) / ysize
                 ' Shifted by half a pixel to the centre of the upper-left pixel, as the world file
                 ' expects.
-                pxMin += pxSizeX / 2
-                pxMax -= pxSizeY / 2
+                pxLeft += pxSizeX / 2
+                pxTop -= pxSizeY / 2
                 ' Six world-file lines: x size, two zero rotations, negative y size because rows
                 ' run south, then the upper-left pixel centre.
                 sw.WriteLine(pxSizeX.ToString)
                 sw.WriteLine("0.0")
                 sw.WriteLine("0.0")
                 sw.WriteLine((pxSizeY * -1).ToString)
-                sw.WriteLine(pxMin.ToString)
-                sw.WriteLine(pxMax.ToString)
+                sw.WriteLine(pxLeft.ToString)
+                sw.WriteLine(pxTop.ToString)
                 sw.Close()
             End If
             bm.Dispose()
